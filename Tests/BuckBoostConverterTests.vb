@@ -1,0 +1,165 @@
+Imports DigitalBuckBoostConverter
+
+''' <summary>
+''' The Digital Buck-Boost Converter panel on the stand-in board 0x0004, which drives a 10 ohm
+''' load from 12000 mV while its output is on: VOut is the lower of the voltage setting and the
+''' current setting x 10, IOut is VOut / 10 and IIn is VOut x IOut / 12000.
+''' </summary>
+Public Class BuckBoostConverterTests
+    Inherits Panel
+
+    Shared Function Readings(ByVal Form As Project) As String
+        Return Form.IInBox.Text & " " & Form.IOutBox.Text & " " & Form.VOutBox.Text
+    End Function
+
+    ''' <summary>
+    ''' Opens a panel and switches the board's output on with these settings.
+    ''' </summary>
+    Shared Function Enabled(ByVal Current As Integer, ByVal Voltage As Integer, ByVal Expected As String) As Project
+        Dim Form As Project = Open(Of Project)()
+        If Form.OutputEnableDisableButton.Text = "Disable" Then Form.OutputEnableDisableButton.PerformClick()
+        Form.ISetBox.Value = Current
+        Form.VSetBox.Value = Voltage
+        Form.OutputEnableDisableButton.PerformClick()
+        Assert.True(Until(Function() Readings(Form) = Expected))
+        Return Form
+    End Function
+
+    ''' <summary>
+    ''' Switches the output off again, so that the next test starts with zero settings.
+    ''' </summary>
+    Shared Sub Disable(ByVal Form As Project)
+        Form.ManualCommunication.Checked = True
+        Form.OutputEnableDisableButton.PerformClick()
+        Assert.True(Until(Function() Readings(Form) = "0 0 0"))
+    End Sub
+
+    <Fact>
+    Sub StartShowsTheBoardsIdentity()
+        Dim Form As Project = Open(Of Project)()
+        Assert.Equal({"Status: Connected", "Input Data Length: 64", "Output Data Length: 64", "Version: 1.02", "Manufacturer: Converter Stand-in", "Product: Digital Buck-Boost Converter", "Serial: 0004-01"},
+                     {Form.LabelStatus.Text, Form.LabelInputDataLength.Text, Form.LabelOutputDataLength.Text, Form.LabelVersion.Text, Form.LabelManufacturer.Text, Form.LabelProduct.Text, Form.LabelSerial.Text})
+        Assert.True(Form.ReadButton.Enabled And Form.DataUpdateButton.Enabled And Form.OutputEnableDisableButton.Enabled)
+    End Sub
+
+    ''' <summary>
+    ''' A first read takes the board's settings, and the output as on when they are set; Read
+    ''' Data reads them again over what was typed. A board with zero settings reads as off.
+    ''' </summary>
+    <Fact>
+    Sub FirstExchangeAndReadDataFillTheFormFromTheBoard()
+        Enabled(1000, 5000, "208 500 5000").Close()
+        Dim Form As Project = Open(Of Project)()
+        Assert.Equal({"Microcontroller: PIC18LF14K50", "Microcontroller Revision: 1", "Disable", "208 500 5000"},
+                     {Form.Microcontroller.Text, Form.MicrocontrollerRevision.Text, Form.OutputEnableDisableButton.Text, Readings(Form)})
+        Assert.Equal({1000D, 5000D}, {Form.ISetBox.Value, Form.VSetBox.Value})
+        Form.ISetBox.Value = 100
+        Form.ReadButton.PerformClick()
+        Assert.True(Until(Function() Form.ISetBox.Value = 1000))
+        Disable(Form)
+        Form.Close()
+        Assert.Equal("Enable", Open(Of Project)().OutputEnableDisableButton.Text)
+    End Sub
+
+    <Fact>
+    Sub SendWritesTheSettingsWithTheEnableFlag()
+        Dim Form As Project = Enabled(1500, 2000, "33 200 2000")
+        Form.VSetBox.Value = 3000
+        Form.DataUpdateButton.PerformClick()
+        Assert.True(Until(Function() Readings(Form) = "75 300 3000"))
+        Disable(Form)
+    End Sub
+
+    ''' <summary>
+    ''' Interval's ticks read while Read is disabled, and send after Send is pressed.
+    ''' </summary>
+    <Fact>
+    Sub CommunicationMethodSetsWhenExchangesRun()
+        Dim Form As Project = Enabled(1500, 2000, "33 200 2000")
+        Form.CommunicationDisabled.Checked = True
+        Form.VSetBox.Value = 3000
+        Pump()
+        Assert.Equal("33 200 2000", Readings(Form))
+        Assert.False(Form.DataUpdateButton.Enabled)
+
+        Form.ManualCommunication.Checked = True
+        Assert.True(Until(Function() Readings(Form) = "75 300 3000"))
+        Form.VSetBox.Value = 4000
+        Pump()
+        Assert.Equal("75 300 3000", Readings(Form))
+
+        Form.USBCommunicationInterval.Value = 20
+        Form.IntervalCommunication.Checked = True
+        Assert.True(Until(Function() Readings(Form) = "133 400 4000"))
+        Assert.False(Form.ReadButton.Enabled)
+        Form.VSetBox.Value = 5000
+        Assert.True(Until(Function() Form.VSetBox.Value = 4000))
+        Form.DataUpdateButton.PerformClick()
+        Assert.True(Form.ReadButton.Enabled And Not Form.DataUpdateButton.Enabled)
+        Assert.True(Typed(Form.VSetBox, 5000, Function() Readings(Form) = "208 500 5000"))
+        Form.ReadButton.PerformClick()
+        Assert.True(Form.DataUpdateButton.Enabled And Not Form.ReadButton.Enabled)
+
+        Form.ContinousCommunication.Checked = True
+        Pump()
+        Assert.True(Typed(Form.VSetBox, 3000, Function() Readings(Form) = "75 300 3000"))
+        Disable(Form)
+    End Sub
+
+    ''' <summary>
+    ''' CV and CC change the labels and request an exchange at once.
+    ''' </summary>
+    <Fact>
+    Sub OperatingModeChangesTheLabelsAndRequestsAnExchange()
+        Dim Form As Project = Enabled(1500, 2000, "33 200 2000")
+        Form.VSetBox.Value = 3000
+        Form.CCRadioButton.Checked = True
+        Assert.True(Until(Function() Readings(Form) = "75 300 3000"))
+        Assert.Equal({"Max Voltage (mV):", "Current (mA):"}, {Form.VSetLabel.Text, Form.ISetLabel.Text})
+        Form.VSetBox.Value = 4000
+        Form.CVRadioButton.Checked = True
+        Assert.True(Until(Function() Readings(Form) = "133 400 4000"))
+        Assert.Equal({"Voltage (mV):", "Max Current (mA):"}, {Form.VSetLabel.Text, Form.ISetLabel.Text})
+        Disable(Form)
+    End Sub
+
+    ''' <summary>
+    ''' Enabling sends the boxes' settings, here limited by the current; disabling sends zeros.
+    ''' </summary>
+    <Fact>
+    Sub OutputEnableAndDisable()
+        Dim Form As Project = Open(Of Project)()
+        Form.ISetBox.Value = 200
+        Form.VSetBox.Value = 5000
+        Form.OutputEnableDisableButton.PerformClick()
+        Assert.True(Until(Function() Readings(Form) = "33 200 2000"))
+        Assert.Equal("Disable", Form.OutputEnableDisableButton.Text)
+        Form.OutputEnableDisableButton.PerformClick()
+        Assert.True(Until(Function() Readings(Form) = "0 0 0"))
+        Assert.Equal("Enable", Form.OutputEnableDisableButton.Text)
+    End Sub
+
+    <Fact>
+    Sub ResetRestartsTheBoardWithItsOutputOff()
+        Dim Form As Project = Enabled(1500, 2000, "33 200 2000")
+        Form.ResetButton.PerformClick()
+        Assert.True(Until(Function() Form.LabelStatus.Text = "Status: Disconnected"))
+        Assert.True(Until(Function() Connected(Form)))
+        Assert.Equal({"Enable", "0 0 0"}, {Form.OutputEnableDisableButton.Text, Readings(Form)})
+    End Sub
+
+    <Fact>
+    Sub BootloaderTakesTheBoardAwayUntilItReturns()
+        Dim Form As Project = Open(Of Project)()
+        Form.BootloaderButton.PerformClick()
+        Assert.True(Until(Function() Form.LabelStatus.Text = "Status: Disconnected"))
+        Assert.False(Form.ReadButton.Enabled Or Form.OutputEnableDisableButton.Enabled)
+        Assert.False(Until(Function() Connected(Form), 1.5))
+        Assert.True(Until(Function() Connected(Form), 5))
+    End Sub
+
+    <Fact>
+    Sub ClosingReleasesTheBoard()
+        ReleasesTheBoardOnClosing(Of Project)()
+    End Sub
+End Class
