@@ -15,7 +15,7 @@ Public Class BuckBoostConverterTests
     ''' <summary>
     ''' Opens a panel and switches the board's output on with these settings.
     ''' </summary>
-    Shared Function Enabled(ByVal Current As Integer, ByVal Voltage As Integer, ByVal Expected As String) As Project
+    Shared Function SwitchedOn(ByVal Current As Integer, ByVal Voltage As Integer, ByVal Expected As String) As Project
         Dim Form As Project = Open(Of Project)()
         If Form.OutputEnableDisableButton.Text = "Disable" Then Form.OutputEnableDisableButton.PerformClick()
         Form.ISetBox.Value = Current
@@ -28,7 +28,7 @@ Public Class BuckBoostConverterTests
     ''' <summary>
     ''' Switches the output off again, so that the next test starts with zero settings.
     ''' </summary>
-    Shared Sub Disable(ByVal Form As Project)
+    Shared Sub SwitchOff(ByVal Form As Project)
         Form.ManualCommunication.Checked = True
         Form.OutputEnableDisableButton.PerformClick()
         Assert.True(Until(Function() Readings(Form) = "0 0 0"))
@@ -36,10 +36,7 @@ Public Class BuckBoostConverterTests
 
     <Fact>
     Sub StartShowsTheBoardsIdentity()
-        Dim Form As Project = Open(Of Project)()
-        Assert.Equal({"Status: Connected", "Input Data Length: 64", "Output Data Length: 64", "Version: 1.02", "Manufacturer: Converter Stand-in", "Product: Digital Buck-Boost Converter", "Serial: 0004-01"},
-                     {Form.LabelStatus.Text, Form.LabelInputDataLength.Text, Form.LabelOutputDataLength.Text, Form.LabelVersion.Text, Form.LabelManufacturer.Text, Form.LabelProduct.Text, Form.LabelSerial.Text})
-        Assert.True(Form.ReadButton.Enabled And Form.DataUpdateButton.Enabled And Form.OutputEnableDisableButton.Enabled)
+        ShowsTheIdentity(Of Project)("Digital Buck-Boost Converter", "0004-01")
     End Sub
 
     ''' <summary>
@@ -48,7 +45,7 @@ Public Class BuckBoostConverterTests
     ''' </summary>
     <Fact>
     Sub FirstExchangeAndReadDataFillTheFormFromTheBoard()
-        Enabled(1000, 5000, "208 500 5000").Close()
+        SwitchedOn(1000, 5000, "208 500 5000").Close()
         Dim Form As Project = Open(Of Project)()
         Assert.Equal({"Microcontroller: PIC18LF14K50", "Microcontroller Revision: 1", "Disable", "208 500 5000"},
                      {Form.Microcontroller.Text, Form.MicrocontrollerRevision.Text, Form.OutputEnableDisableButton.Text, Readings(Form)})
@@ -56,18 +53,18 @@ Public Class BuckBoostConverterTests
         Form.ISetBox.Value = 100
         Form.ReadButton.PerformClick()
         Assert.True(Until(Function() Form.ISetBox.Value = 1000))
-        Disable(Form)
+        SwitchOff(Form)
         Form.Close()
         Assert.Equal("Enable", Open(Of Project)().OutputEnableDisableButton.Text)
     End Sub
 
     <Fact>
     Sub SendWritesTheSettingsWithTheEnableFlag()
-        Dim Form As Project = Enabled(1500, 2000, "33 200 2000")
+        Dim Form As Project = SwitchedOn(1500, 2000, "33 200 2000")
         Form.VSetBox.Value = 3000
         Form.DataUpdateButton.PerformClick()
         Assert.True(Until(Function() Readings(Form) = "75 300 3000"))
-        Disable(Form)
+        SwitchOff(Form)
     End Sub
 
     ''' <summary>
@@ -75,7 +72,7 @@ Public Class BuckBoostConverterTests
     ''' </summary>
     <Fact>
     Sub CommunicationMethodSetsWhenExchangesRun()
-        Dim Form As Project = Enabled(1500, 2000, "33 200 2000")
+        Dim Form As Project = SwitchedOn(1500, 2000, "33 200 2000")
         Form.CommunicationDisabled.Checked = True
         Form.VSetBox.Value = 3000
         Pump()
@@ -103,7 +100,7 @@ Public Class BuckBoostConverterTests
         Form.ContinousCommunication.Checked = True
         Pump()
         Assert.True(Typed(Form.VSetBox, 3000, Function() Readings(Form) = "75 300 3000"))
-        Disable(Form)
+        SwitchOff(Form)
     End Sub
 
     ''' <summary>
@@ -111,7 +108,7 @@ Public Class BuckBoostConverterTests
     ''' </summary>
     <Fact>
     Sub OperatingModeChangesTheLabelsAndRequestsAnExchange()
-        Dim Form As Project = Enabled(1500, 2000, "33 200 2000")
+        Dim Form As Project = SwitchedOn(1500, 2000, "33 200 2000")
         Form.VSetBox.Value = 3000
         Form.CCRadioButton.Checked = True
         Assert.True(Until(Function() Readings(Form) = "75 300 3000"))
@@ -120,7 +117,7 @@ Public Class BuckBoostConverterTests
         Form.CVRadioButton.Checked = True
         Assert.True(Until(Function() Readings(Form) = "133 400 4000"))
         Assert.Equal({"Voltage (mV):", "Max Current (mA):"}, {Form.VSetLabel.Text, Form.ISetLabel.Text})
-        Disable(Form)
+        SwitchOff(Form)
     End Sub
 
     ''' <summary>
@@ -141,25 +138,23 @@ Public Class BuckBoostConverterTests
 
     <Fact>
     Sub ResetRestartsTheBoardWithItsOutputOff()
-        Dim Form As Project = Enabled(1500, 2000, "33 200 2000")
-        Form.ResetButton.PerformClick()
-        Assert.True(Until(Function() Form.LabelStatus.Text = "Status: Disconnected"))
-        Assert.True(Until(Function() Connected(Form)))
+        Dim Form As Project = SwitchedOn(1500, 2000, "33 200 2000")
+        Assert.True(Replugs(Form, "ResetButton"))
         Assert.Equal({"Enable", "0 0 0"}, {Form.OutputEnableDisableButton.Text, Readings(Form)})
     End Sub
 
     <Fact>
     Sub BootloaderTakesTheBoardAwayUntilItReturns()
-        Dim Form As Project = Open(Of Project)()
-        Form.BootloaderButton.PerformClick()
-        Assert.True(Until(Function() Form.LabelStatus.Text = "Status: Disconnected"))
-        Assert.False(Form.ReadButton.Enabled Or Form.OutputEnableDisableButton.Enabled)
-        Assert.False(Until(Function() Connected(Form), 1.5))
-        Assert.True(Until(Function() Connected(Form), 5))
+        BootloaderTakesTheBoardAway(Of Project)()
     End Sub
 
     <Fact>
     Sub ClosingReleasesTheBoard()
         ReleasesTheBoardOnClosing(Of Project)()
+    End Sub
+
+    <Fact>
+    Sub OneCommandGoesOutAtATimeInItsOrder()
+        CommandsGoOutOneAtATime(Of Project)()
     End Sub
 End Class

@@ -25,10 +25,7 @@ Public Class BuckConverterTests
 
     <Fact>
     Sub StartShowsTheBoardsIdentity()
-        Dim Form As Project = Open(Of Project)()
-        Assert.Equal({"Status: Connected", "Input Data Length: 64", "Output Data Length: 64", "Version: 1.02", "Manufacturer: Converter Stand-in", "Product: Digital Buck Converter", "Serial: 0003-01"},
-                     {Form.LabelStatus.Text, Form.LabelInputDataLength.Text, Form.LabelOutputDataLength.Text, Form.LabelVersion.Text, Form.LabelManufacturer.Text, Form.LabelProduct.Text, Form.LabelSerial.Text})
-        Assert.True(Form.ReadButton.Enabled And Form.DataUpdateButton.Enabled And Form.VSetBox.Enabled)
+        ShowsTheIdentity(Of Project)("Digital Buck Converter", "0003-01")
     End Sub
 
     ''' <summary>
@@ -104,6 +101,7 @@ Public Class BuckConverterTests
         Pump()
         Assert.True(Typed(Form.VSetBox, 4800, Function() Form.PWMDutyBox.Text = "39.98"))
         Form.ManualCommunication.Checked = True
+        Pump()
     End Sub
 
     ''' <summary>
@@ -126,20 +124,13 @@ Public Class BuckConverterTests
         Form.VSetBox.Value = 7000
         Form.DataUpdateButton.PerformClick()
         Assert.True(Until(Function() Form.VRefBox.Text = "6991"))
-        Form.ResetButton.PerformClick()
-        Assert.True(Until(Function() Form.LabelStatus.Text = "Status: Disconnected"))
-        Assert.True(Until(Function() Connected(Form)))
+        Assert.True(Replugs(Form, "ResetButton"))
         Assert.Equal(5000D, Form.VSetBox.Value)
     End Sub
 
     <Fact>
     Sub BootloaderTakesTheBoardAwayUntilItReturns()
-        Dim Form As Project = Open(Of Project)()
-        Form.BootloaderButton.PerformClick()
-        Assert.True(Until(Function() Form.LabelStatus.Text = "Status: Disconnected"))
-        Assert.False(Form.ReadButton.Enabled Or Form.VSetBox.Enabled)
-        Assert.False(Until(Function() Connected(Form), 1.5))
-        Assert.True(Until(Function() Connected(Form), 5))
+        BootloaderTakesTheBoardAway(Of Project)()
     End Sub
 
     <Fact>
@@ -147,20 +138,8 @@ Public Class BuckConverterTests
         ReleasesTheBoardOnClosing(Of Project)()
     End Sub
 
-    ''' <summary>
-    ''' One command goes in each report, reset before bootloader before read before write: with
-    ''' both asked for, the board resets, and only the next exchange enters the bootloader.
-    ''' </summary>
     <Fact>
     Sub OneCommandGoesOutAtATimeInItsOrder()
-        Dim Form As Project = Open(Of Project)()
-        Form.BootloaderButton.PerformClick()
-        Form.ResetButton.PerformClick()
-        Assert.True(Until(Function() Form.LabelStatus.Text = "Status: Disconnected"))
-        Assert.True(Until(Function() Connected(Form), 1.5))
-        Form.ReadButton.PerformClick()
-        Assert.True(Until(Function() Form.LabelStatus.Text = "Status: Disconnected"))
-        Assert.False(Until(Function() Connected(Form), 1.5))
-        Assert.True(Until(Function() Connected(Form), 5))
+        CommandsGoOutOneAtATime(Of Project)()
     End Sub
 End Class

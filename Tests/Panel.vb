@@ -16,6 +16,15 @@ Public Class Panel
     Declare Function readlink Lib "libc" (ByVal Path As String, ByVal Buffer As Byte(), ByVal Size As Integer) As Integer
 
     ''' <summary>
+    ''' Each panel's worker loops for the life of the process and holds a pool thread, so the pool
+    ''' starts with room for every panel that the tests open.
+    ''' </summary>
+    Shared Sub New()
+        ThreadPool.SetMaxThreads(1000, 1000)
+        ThreadPool.SetMinThreads(500, 500)
+    End Sub
+
+    ''' <summary>
     ''' Pumps messages until Condition holds, and says whether it did within the time.
     ''' </summary>
     Shared Function Until(ByVal Condition As Func(Of Boolean), Optional ByVal Seconds As Double = 5) As Boolean
@@ -57,6 +66,36 @@ Public Class Panel
         Return Shown(Form, "LabelStatus") = "Status: Connected" AndAlso Shown(Form, "Microcontroller") <> "Microcontroller: N/A"
     End Function
 
+    ''' <summary>
+    ''' Whether the controls that need a board are enabled: all of them, or none.
+    ''' </summary>
+    Shared Function Enabled(ByVal Form As Form) As Boolean?
+        Dim States = {"ReadButton", "ResetButton", "BootloaderButton", "VSetBox"}.Select(Function(Name) Form.Controls.Find(Name, True)(0).Enabled).Distinct().ToArray()
+        Return If(States.Length = 1, States(0), New Boolean?)
+    End Function
+
+    Shared Sub Click(ByVal Form As Form, ByVal Name As String)
+        CType(Form.Controls.Find(Name, True)(0), Button).PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Records each status that the panel shows from now on, however briefly.
+    ''' </summary>
+    Shared Function Statuses(ByVal Form As Form) As List(Of String)
+        Dim Seen As New List(Of String)
+        AddHandler Form.Controls.Find("LabelStatus", True)(0).TextChanged, Sub(Label, E) Seen.Add(CType(Label, Control).Text)
+        Return Seen
+    End Function
+
+    ''' <summary>
+    ''' Clicks the button, and says whether the panel lost its board and connected again in time.
+    ''' </summary>
+    Shared Function Replugs(ByVal Form As Form, ByVal Name As String, Optional ByVal Seconds As Double = 5) As Boolean
+        Dim Seen As List(Of String) = Statuses(Form)
+        Click(Form, Name)
+        Return Until(Function() Seen.Contains("Status: Disconnected") AndAlso Connected(Form), Seconds)
+    End Function
+
     Shared Function Open(Of T As {Form, New})() As T
         Dim Form As New T
         Opened.Add(Form)
@@ -72,6 +111,33 @@ Public Class Panel
         Dim Target(255) As Byte
         Return Directory.GetFiles("/proc/self/fd").Count(Function(Fd) Text.Encoding.UTF8.GetString(Target, 0, Math.Max(0, readlink(Fd, Target, 256))).StartsWith("/dev/pts/"))
     End Function
+
+    Shared Sub ShowsTheIdentity(Of T As {Form, New})(ByVal Product As String, ByVal Serial As String)
+        Dim Form As T = Open(Of T)()
+        Assert.Equal({"Status: Connected", "Input Data Length: 64", "Output Data Length: 64", "Version: 1.02", "Manufacturer: Converter Stand-in", "Product: " & Product, "Serial: " & Serial},
+                     {"LabelStatus", "LabelInputDataLength", "LabelOutputDataLength", "LabelVersion", "LabelManufacturer", "LabelProduct", "LabelSerial"}.Select(Function(Name) Shown(Form, Name)).ToArray())
+        Assert.True(Enabled(Form))
+    End Sub
+
+    Shared Sub BootloaderTakesTheBoardAway(Of T As {Form, New})()
+        Dim Form As T = Open(Of T)()
+        Click(Form, "BootloaderButton")
+        Assert.True(Until(Function() Shown(Form, "LabelStatus") = "Status: Disconnected"))
+        Assert.False(Enabled(Form))
+        Assert.False(Until(Function() Connected(Form), 1.5))
+        Assert.True(Until(Function() Connected(Form), 5))
+    End Sub
+
+    ''' <summary>
+    ''' One command goes in each report, reset before bootloader before read: with all three
+    ''' asked for at once, the board resets and is back at once, not after the bootloader's wait.
+    ''' </summary>
+    Shared Sub CommandsGoOutOneAtATime(Of T As {Form, New})()
+        Dim Form As T = Open(Of T)()
+        Click(Form, "ReadButton")
+        Click(Form, "BootloaderButton")
+        Assert.True(Replugs(Form, "ResetButton", 1.5))
+    End Sub
 
     Shared Sub ReleasesTheBoardOnClosing(Of T As {Form, New})()
         Dim Before As Integer = BoardHandles()
@@ -120,23 +186,16 @@ Public Class BothPanels
 
     ''' <summary>
     ''' A reset takes a board off the bus and plugs it in again: its panel disconnects and connects
-    ''' again, while the other panel, whose board stays, stays connected.
+    ''' again, while the other panel, whose board stays, shows no change.
     ''' </summary>
     <Fact>
     Sub EachPanelFollowsItsOwnBoardBeingRemovedAndPluggedIn()
-        Dim Buck As DigitalBuckConverter.Project = Open(Of DigitalBuckConverter.Project)()
-        Dim BuckBoost As DigitalBuckBoostConverter.Project = Open(Of DigitalBuckBoostConverter.Project)()
-        For Each Pair In {({CType(Buck, Form), BuckBoost}), ({CType(BuckBoost, Form), Buck})}
-            Dim Replugged As Form = Pair(0), Steady As Form = Pair(1)
-            Dim StayedConnected As Boolean = True
-            Dim Watch = Function(Condition As Func(Of Boolean)) Until(Function()
-                                                                           StayedConnected = StayedConnected And Connected(Steady)
-                                                                           Return Condition()
-                                                                       End Function)
-            CType(Replugged.Controls.Find("ResetButton", True)(0), Button).PerformClick()
-            Assert.True(Watch(Function() Shown(Replugged, "LabelStatus") = "Status: Disconnected"))
-            Assert.True(Watch(Function() Connected(Replugged)))
-            Assert.True(StayedConnected)
+        Dim Buck As Form = Open(Of DigitalBuckConverter.Project)()
+        Dim BuckBoost As Form = Open(Of DigitalBuckBoostConverter.Project)()
+        For Each Pair In {({Buck, BuckBoost}), ({BuckBoost, Buck})}
+            Dim Steady As List(Of String) = Statuses(Pair(1))
+            Assert.True(Replugs(Pair(0), "ResetButton"))
+            Assert.Empty(Steady)
         Next
     End Sub
 End Class

@@ -50,13 +50,14 @@ static void *windows[16], *domains[16];  /* windows registered for device notifi
 static void *mono(const char *name) { return dlsym(RTLD_DEFAULT, name); }
 #define CALL(type, name) ((type)mono(#name))
 
-static void *invoke(void *image, const char *space, const char *cls, const char *method, void **args)
+/* Runs the named method of klass on obj (NULL for a static method), with args. */
+static void *invoke(void *klass, void *obj, const char *method, void **args)
 {
-    void *klass = CALL(void *(*)(void *, const char *, const char *), mono_class_from_name)(image, space, cls);
     void *desc = CALL(void *(*)(const char *, int), mono_method_desc_new)(method, 1);
     void *m = CALL(void *(*)(void *, void *), mono_method_desc_search_in_class)(desc, klass);
     void *exc = NULL;
-    void *result = CALL(void *(*)(void *, void *, void **, void **), mono_runtime_invoke)(m, NULL, args, &exc);
+    CALL(void (*)(void *), mono_method_desc_free)(desc);
+    void *result = CALL(void *(*)(void *, void *, void **, void **), mono_runtime_invoke)(m, obj, args, &exc);
     return exc ? NULL : result;
 }
 
@@ -79,9 +80,16 @@ static void notify(int event, const char *path)
             continue;
         void *thread = CALL(void *(*)(void *), mono_thread_attach)(domain);
         void *image = CALL(void *(*)(const char *), mono_image_loaded)("System.Windows.Forms");
+        void *xplatui = CALL(void *(*)(void *, const char *, const char *), mono_class_from_name)(image, "System.Windows.Forms", "XplatUI");
         void *args[] = {&window, &message, &wparam, &lparam};
-        invoke(image, "System.Windows.Forms", "XplatUI",
-               "System.Windows.Forms.XplatUI:PostMessage(intptr,System.Windows.Forms.Msg,intptr,intptr)", args);
+        invoke(xplatui, NULL, "System.Windows.Forms.XplatUI:PostMessage(intptr,System.Windows.Forms.Msg,intptr,intptr)", args);
+        /* Posting only queues the message: wake the window's thread, which may be waiting on
+           its X connection, as Windows wakes a thread for a posted message. */
+        void *driver = NULL;
+        CALL(void (*)(void *, void *, void *), mono_field_static_get_value)(
+            CALL(void *(*)(void *, void *), mono_class_vtable)(domain, xplatui),
+            CALL(void *(*)(void *, const char *), mono_class_get_field_from_name)(xplatui, "driver"), &driver);
+        invoke(CALL(void *(*)(void *), mono_object_get_class)(driver), driver, "System.Windows.Forms.XplatUIX11:WakeupMain()", NULL);
         CALL(void (*)(void *), mono_thread_detach)(thread);
     }
 }
@@ -223,8 +231,8 @@ intptr_t CreateFile(const char *path, uint32_t access, uint32_t share, void *sec
     if (!file_access)
         file_access = 1;  /* a query-only open */
     void *args[] = {CALL(void *(*)(void *, const char *), mono_string_new)(domain, path), &mode, &file_access, &file_share, &options, &error};
-    void *handle = invoke(CALL(void *(*)(void), mono_get_corlib)(), "System.IO", "MonoIO",
-                          "System.IO.MonoIO:Open(string,System.IO.FileMode,System.IO.FileAccess,System.IO.FileShare,System.IO.FileOptions,System.IO.MonoIOError&)", args);
+    void *monoio = CALL(void *(*)(void *, const char *, const char *), mono_class_from_name)(CALL(void *(*)(void), mono_get_corlib)(), "System.IO", "MonoIO");
+    void *handle = invoke(monoio, NULL, "System.IO.MonoIO:Open(string,System.IO.FileMode,System.IO.FileAccess,System.IO.FileShare,System.IO.FileOptions,System.IO.MonoIOError&)", args);
     return handle ? *(intptr_t *)CALL(void *(*)(void *), mono_object_unbox)(handle) : -1;
 }
 
