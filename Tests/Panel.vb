@@ -124,7 +124,7 @@ Public Class Panel
         Click(Form, "BootloaderButton")
         Assert.True(Until(Function() Shown(Form, "LabelStatus") = "Status: Disconnected"))
         Assert.False(Enabled(Form))
-        Assert.False(Until(Function() Connected(Form), 1.5))
+        Assert.False(Until(Function() Connected(Form), 2))
         Assert.True(Until(Function() Connected(Form), 5))
     End Sub
 
@@ -136,7 +136,7 @@ Public Class Panel
         Dim Form As T = Open(Of T)()
         Click(Form, "ReadButton")
         Click(Form, "BootloaderButton")
-        Assert.True(Replugs(Form, "ResetButton", 1.5))
+        Assert.True(Replugs(Form, "ResetButton", 2))
     End Sub
 
     Shared Sub ReleasesTheBoardOnClosing(Of T As {Form, New})()

@@ -182,7 +182,7 @@ static void *serve(void *arg)
             b->path[0] = 0;
             pthread_mutex_unlock(&lock);
             notify(DBT_DEVICEREMOVECOMPLETE, path);
-            usleep(command == 0xAA55 ? 300000 : 3000000);
+            usleep(command == 0xAA55 ? 300000 : 4000000);
             plug(b);
             notify(DBT_DEVICEARRIVAL, b->path);
             return NULL;
