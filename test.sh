@@ -10,7 +10,7 @@ fi
 dotnet build Converters.sln -v q -nologo
 runner=$(find "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net472" -name xunit.console.exe)
 status=0
-xvfb-run -a stubs/mono.sh --debug "$runner" Tests/bin/Debug/net48/Tests.dll -noshadow -parallel none | tee Tests/bin/run.log || status=$?
+xvfb-run -a timeout 900 stubs/mono.sh --debug "$runner" Tests/bin/Debug/net48/Tests.dll -noshadow -parallel none | tee Tests/bin/run.log || status=$?
 # The closing line in the plain form: N passed, N failed.
 sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' Tests/bin/run.log |
   awk '{ print $1 - $2 - $3 - $4 " passed, " $2 + $3 " failed" }'

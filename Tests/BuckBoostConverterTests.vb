@@ -6,7 +6,7 @@ Imports DigitalBuckBoostConverter
 ''' current setting x 10, IOut is VOut / 10 and IIn is VOut x IOut / 12000.
 ''' </summary>
 Public Class BuckBoostConverterTests
-    Inherits Panel
+    Inherits PanelTests(Of Project)
 
     Shared Function Readings(ByVal Form As Project) As String
         Return Form.IInBox.Text & " " & Form.IOutBox.Text & " " & Form.VOutBox.Text
@@ -36,7 +36,7 @@ Public Class BuckBoostConverterTests
 
     <Fact>
     Sub StartShowsTheBoardsIdentity()
-        ShowsTheIdentity(Of Project)("Digital Buck-Boost Converter", "0004-01")
+        ShowsTheIdentity("Digital Buck-Boost Converter", "0004-01")
     End Sub
 
     ''' <summary>
@@ -141,20 +141,5 @@ Public Class BuckBoostConverterTests
         Dim Form As Project = SwitchedOn(1500, 2000, "33 200 2000")
         Assert.True(Replugs(Form, "ResetButton"))
         Assert.Equal({"Enable", "0 0 0"}, {Form.OutputEnableDisableButton.Text, Readings(Form)})
-    End Sub
-
-    <Fact>
-    Sub BootloaderTakesTheBoardAwayUntilItReturns()
-        BootloaderTakesTheBoardAway(Of Project)()
-    End Sub
-
-    <Fact>
-    Sub ClosingReleasesTheBoard()
-        ReleasesTheBoardOnClosing(Of Project)()
-    End Sub
-
-    <Fact>
-    Sub OneCommandGoesOutAtATimeInItsOrder()
-        CommandsGoOutOneAtATime(Of Project)()
     End Sub
 End Class

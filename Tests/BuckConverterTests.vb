@@ -5,7 +5,7 @@ Imports DigitalBuckConverter
 ''' whose PWM duty is VSet x 1023 / 12000.
 ''' </summary>
 Public Class BuckConverterTests
-    Inherits Panel
+    Inherits PanelTests(Of Project)
 
     Shared Function Settings(ByVal Form As Project) As Decimal()
         Return {Form.VIncrementBox.Value, Form.VOffsetBox.Value, Form.VInADCFactorBox.Value, Form.VSetMaxBox.Value, Form.VSetMinBox.Value, Form.VSetBox.Value, Form.PGainBox.Value, Form.IGainBox.Value, Form.DGainBox.Value}
@@ -25,7 +25,7 @@ Public Class BuckConverterTests
 
     <Fact>
     Sub StartShowsTheBoardsIdentity()
-        ShowsTheIdentity(Of Project)("Digital Buck Converter", "0003-01")
+        ShowsTheIdentity("Digital Buck Converter", "0003-01")
     End Sub
 
     ''' <summary>
@@ -126,20 +126,5 @@ Public Class BuckConverterTests
         Assert.True(Until(Function() Form.VRefBox.Text = "6991"))
         Assert.True(Replugs(Form, "ResetButton"))
         Assert.Equal(5000D, Form.VSetBox.Value)
-    End Sub
-
-    <Fact>
-    Sub BootloaderTakesTheBoardAwayUntilItReturns()
-        BootloaderTakesTheBoardAway(Of Project)()
-    End Sub
-
-    <Fact>
-    Sub ClosingReleasesTheBoard()
-        ReleasesTheBoardOnClosing(Of Project)()
-    End Sub
-
-    <Fact>
-    Sub OneCommandGoesOutAtATimeInItsOrder()
-        CommandsGoOutOneAtATime(Of Project)()
     End Sub
 End Class

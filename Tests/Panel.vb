@@ -101,6 +101,9 @@ Public Class Panel
         Opened.Add(Form)
         Form.Show()
         Assert.True(Until(Function() Connected(Form)))
+        ' A mode that the first read sets requests one more exchange: it finishes before the test
+        ' acts, as a person waits for the panel to settle.
+        Pump(0.3)
         Return Form
     End Function
 
@@ -112,14 +115,34 @@ Public Class Panel
         Return Directory.GetFiles("/proc/self/fd").Count(Function(Fd) Text.Encoding.UTF8.GetString(Target, 0, Math.Max(0, readlink(Fd, Target, 256))).StartsWith("/dev/pts/"))
     End Function
 
-    Shared Sub ShowsTheIdentity(Of T As {Form, New})(ByVal Product As String, ByVal Serial As String)
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each Form In Opened
+            If Not Form.IsDisposed Then Form.Close()
+        Next
+        Opened.Clear()
+        Pump(0.1)
+        ' The closed panels' drawing objects are finalized now, while nothing draws: libgdiplus
+        ' is not safe to use from two threads at once.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+    End Sub
+End Class
+
+''' <summary>
+''' The tests that run the same way on either panel.
+''' </summary>
+Public MustInherit Class PanelTests(Of T As {Form, New})
+    Inherits Panel
+
+    Shared Sub ShowsTheIdentity(ByVal Product As String, ByVal Serial As String)
         Dim Form As T = Open(Of T)()
         Assert.Equal({"Status: Connected", "Input Data Length: 64", "Output Data Length: 64", "Version: 1.02", "Manufacturer: Converter Stand-in", "Product: " & Product, "Serial: " & Serial},
                      {"LabelStatus", "LabelInputDataLength", "LabelOutputDataLength", "LabelVersion", "LabelManufacturer", "LabelProduct", "LabelSerial"}.Select(Function(Name) Shown(Form, Name)).ToArray())
         Assert.True(Enabled(Form))
     End Sub
 
-    Shared Sub BootloaderTakesTheBoardAway(Of T As {Form, New})()
+    <Fact>
+    Sub BootloaderTakesTheBoardAwayUntilItReturns()
         Dim Form As T = Open(Of T)()
         Click(Form, "BootloaderButton")
         Assert.True(Until(Function() Shown(Form, "LabelStatus") = "Status: Disconnected"))
@@ -132,28 +155,22 @@ Public Class Panel
     ''' One command goes in each report, reset before bootloader before read: with all three
     ''' asked for at once, the board resets and is back at once, not after the bootloader's wait.
     ''' </summary>
-    Shared Sub CommandsGoOutOneAtATime(Of T As {Form, New})()
+    <Fact>
+    Sub OneCommandGoesOutAtATimeInItsOrder()
         Dim Form As T = Open(Of T)()
         Click(Form, "ReadButton")
         Click(Form, "BootloaderButton")
         Assert.True(Replugs(Form, "ResetButton", 2))
     End Sub
 
-    Shared Sub ReleasesTheBoardOnClosing(Of T As {Form, New})()
+    <Fact>
+    Sub ClosingReleasesTheBoard()
         Dim Before As Integer = BoardHandles()
         Dim Form As T = Open(Of T)()
         Assert.Equal(Before + 1, BoardHandles())
         Form.Close()
         Assert.Equal(Before, BoardHandles())
         Open(Of T)()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each Form In Opened
-            If Not Form.IsDisposed Then Form.Close()
-        Next
-        Opened.Clear()
-        Pump(0.1)
     End Sub
 End Class
 
