@@ -170,8 +170,8 @@ static void *serve(void *arg)
                 return NULL;
         if (command == 0xAA55 || command == 0xAA64) {
             /* Reset or bootloader: once the answer is read, the board leaves the bus, then
-               comes back as the converter, at once after a reset, with nothing to program
-               after a few seconds in the bootloader. */
+               comes back as the converter in its power-on state, a moment later after a
+               reset, and after a few seconds in the bootloader, with nothing to program. */
             usleep(200000);
             char path[64];
             pthread_mutex_lock(&lock);
@@ -197,7 +197,7 @@ static void start(void)
     pthread_once(&once, power_up);
 }
 
-/* The present board whose device path is path, or whose slave a handle opened. */
+/* The present board whose device path is path. */
 static Board *board_at(const char *path)
 {
     Board *found = NULL;
@@ -210,6 +210,7 @@ static Board *board_at(const char *path)
     return found;
 }
 
+/* The present board whose pseudo-terminal the handle has open. */
 static Board *board_of(intptr_t handle)
 {
     char path[64];
