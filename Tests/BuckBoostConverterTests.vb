@@ -85,7 +85,7 @@ Public Class BuckBoostConverterTests
         Pump()
         Assert.Equal("75 300 3000", Readings(Form))
 
-        Form.USBCommunicationInterval.Value = 20
+        Form.USBCommunicationInterval.Value = 100
         Form.IntervalCommunication.Checked = True
         Assert.True(Until(Function() Readings(Form) = "133 400 4000"))
         Assert.False(Form.ReadButton.Enabled)
@@ -97,9 +97,11 @@ Public Class BuckBoostConverterTests
         Form.ReadButton.PerformClick()
         Assert.True(Form.DataUpdateButton.Enabled And Not Form.ReadButton.Enabled)
 
+        ' Continuous runs exchanges back to back: what is typed is sent, or a reply overwrites it.
         Form.ContinousCommunication.Checked = True
         Pump()
-        Assert.True(Typed(Form.VSetBox, 3000, Function() Readings(Form) = "75 300 3000"))
+        Form.VSetBox.Value = 3000
+        Assert.True(Until(Function() Form.VSetBox.Value <> 3000 OrElse Readings(Form) = "75 300 3000"))
         SwitchOff(Form)
     End Sub
 

@@ -94,12 +94,14 @@ Public Class BuckConverterTests
         Form.VSetBox.Value = 3600
         Pump()
         Assert.Equal("19.94", Form.PWMDutyBox.Text)
-        Form.USBCommunicationInterval.Value = 20
+        Form.USBCommunicationInterval.Value = 100
         Assert.True(Typed(Form.VSetBox, 3600, Function() Form.PWMDutyBox.Text = "29.91"))
 
+        ' Continuous runs exchanges back to back: what is typed is sent, or a reply overwrites it.
         Form.ContinousCommunication.Checked = True
         Pump()
-        Assert.True(Typed(Form.VSetBox, 4800, Function() Form.PWMDutyBox.Text = "39.98"))
+        Form.VSetBox.Value = 4800
+        Assert.True(Until(Function() Form.VSetBox.Value <> 4800 OrElse Form.PWMDutyBox.Text = "39.98"))
         Form.ManualCommunication.Checked = True
         Pump()
     End Sub

@@ -165,6 +165,9 @@ static void *serve(void *arg)
             b->mode = out[7];
         }
         answer(b, in);
+        /* The answer comes on the board's next poll of its interrupt endpoint, 20 ms on. This
+           also keeps a panel's first reply from reaching the form before Mono has shown it. */
+        usleep(20000);
         for (ssize_t sent = 0, n; sent < REPORT; sent += n > 0 ? n : 0)
             if ((n = write(b->master, in + sent, REPORT - sent)) < 0 && errno != EINTR)
                 return NULL;
