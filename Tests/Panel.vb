@@ -25,13 +25,18 @@ Public Class Panel
     End Sub
 
     ''' <summary>
-    ''' Pumps messages until Condition holds, and says whether it did within the time.
+    ''' Pumps messages until Condition holds, and says whether it did within the time. Once it
+    ''' holds, replies still on the way land before the test acts, as a person lets the panel
+    ''' settle: a reply overwrites the boxes with what its report carried.
     ''' </summary>
     Shared Function Until(ByVal Condition As Func(Of Boolean), Optional ByVal Seconds As Double = 5) As Boolean
         Dim Deadline As Date = Date.Now.AddSeconds(Seconds)
         Do
             Application.DoEvents()
-            If Condition() Then Return True
+            If Condition() Then
+                Pump(0.2)
+                Return True
+            End If
             Thread.Sleep(5)
         Loop While Date.Now < Deadline
         Return False
@@ -41,7 +46,11 @@ Public Class Panel
     ''' Pumps messages for a while, for exchanges that change nothing on screen.
     ''' </summary>
     Shared Sub Pump(Optional ByVal Seconds As Double = 0.5)
-        Until(Function() False, Seconds)
+        Dim Deadline As Date = Date.Now.AddSeconds(Seconds)
+        Do
+            Application.DoEvents()
+            Thread.Sleep(5)
+        Loop While Date.Now < Deadline
     End Sub
 
     ''' <summary>
@@ -101,9 +110,6 @@ Public Class Panel
         Opened.Add(Form)
         Form.Show()
         Assert.True(Until(Function() Connected(Form)))
-        ' A mode that the first read sets requests one more exchange: it finishes before the test
-        ' acts, as a person waits for the panel to settle.
-        Pump(0.3)
         Return Form
     End Function
 
