@@ -89,8 +89,7 @@ Public Class BuckBoostConverterTests
         Form.IntervalCommunication.Checked = True
         Assert.True(Until(Function() Readings(Form) = "133 400 4000"))
         Assert.False(Form.ReadButton.Enabled)
-        Form.VSetBox.Value = 5000
-        Assert.True(Until(Function() Form.VSetBox.Value = 4000))
+        Assert.False(Typed(Form.VSetBox, 5000, Function() Readings(Form) <> "133 400 4000", 1))
         Form.DataUpdateButton.PerformClick()
         Assert.True(Form.ReadButton.Enabled And Not Form.DataUpdateButton.Enabled)
         Assert.True(Typed(Form.VSetBox, 5000, Function() Readings(Form) = "208 500 5000"))

@@ -57,11 +57,11 @@ Public Class Panel
     ''' Types Value into Box until Condition holds: while exchanges run back to back, a reply can
     ''' overwrite what was typed before the next report took it.
     ''' </summary>
-    Shared Function Typed(ByVal Box As NumericUpDown, ByVal Value As Decimal, ByVal Condition As Func(Of Boolean)) As Boolean
+    Shared Function Typed(ByVal Box As NumericUpDown, ByVal Value As Decimal, ByVal Condition As Func(Of Boolean), Optional ByVal Seconds As Double = 5) As Boolean
         Return Until(Function()
                          Box.Value = Value
                          Return Condition()
-                     End Function)
+                     End Function, Seconds)
     End Function
 
     Shared Function Shown(ByVal Form As Form, ByVal Name As String) As String
