@@ -46,11 +46,7 @@ Public Class Panel
     ''' Pumps messages for a while, for exchanges that change nothing on screen.
     ''' </summary>
     Shared Sub Pump(Optional ByVal Seconds As Double = 0.5)
-        Dim Deadline As Date = Date.Now.AddSeconds(Seconds)
-        Do
-            Application.DoEvents()
-            Thread.Sleep(5)
-        Loop While Date.Now < Deadline
+        Until(Function() False, Seconds)
     End Sub
 
     ''' <summary>
