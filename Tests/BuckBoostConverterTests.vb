@@ -1,3 +1,4 @@
+Imports System.IO
 Imports DigitalBuckBoostConverter
 
 ''' <summary>
@@ -34,8 +35,29 @@ Public Class BuckBoostConverterTests
         Assert.True(Until(Function() Readings(Form) = "0 0 0"))
     End Sub
 
+    ''' <summary>
+    ''' The device path of the board: the handle that a panel lets go of when it closes.
+    ''' </summary>
+    Shared Function BoardPath() As String
+        Dim Form As Project = Open(Of Project)()
+        Dim Released As List(Of String) = BoardHandles().ToList()
+        Form.Close()
+        Array.ForEach(BoardHandles(), Sub(Path) Released.Remove(Path))
+        Return Released.Single()
+    End Function
+
+    ''' <summary>
+    ''' A board that another program holds, so that it cannot be opened for writing, shows as
+    ''' disconnected. It opens the board before any panel does, as the first of a file's handles
+    ''' sets its share mode.
+    ''' </summary>
     <Fact>
     Sub StartShowsTheBoardsIdentity()
+        Using Holder As New FileStream(BoardPath(), FileMode.Open, FileAccess.Read, FileShare.Read)
+            Dim Form As Project = Open(Of Project)(False)
+            Assert.Equal("Status: Disconnected", Form.LabelStatus.Text)
+            Assert.False(Enabled(Form))
+        End Using
         ShowsTheIdentity("Digital Buck-Boost Converter", "0004-01")
     End Sub
 
@@ -56,6 +78,17 @@ Public Class BuckBoostConverterTests
         SwitchOff(Form)
         Form.Close()
         Assert.Equal("Enable", Open(Of Project)().OutputEnableDisableButton.Text)
+
+        ' Settings above the boxes' Maximum, 2000 mA and 16000 mV with the output on, read as the
+        ' Maximum, and the readings still show.
+        Using Board As New FileStream(BoardPath(), FileMode.Open, FileAccess.ReadWrite, FileShare.ReadWrite, 1)
+            Board.Write(New Byte() {0, &H55, &HAA, &H7, &HD0, &H3E, &H80, &H55}.Concat(New Byte(56) {}).ToArray(), 0, 65)
+            Board.Read(New Byte(64) {}, 0, 65)
+        End Using
+        Form = Open(Of Project)()
+        Assert.True(Until(Function() Readings(Form) = "2133 1600 16000"))
+        Assert.Equal({1500D, 15000D}, {Form.ISetBox.Value, Form.VSetBox.Value})
+        SwitchOff(Form)
     End Sub
 
     <Fact>

@@ -101,20 +101,21 @@ Public Class Panel
         Return Until(Function() Seen.Contains("Status: Disconnected") AndAlso Connected(Form), Seconds)
     End Function
 
-    Shared Function Open(Of T As {Form, New})() As T
+    Shared Function Open(Of T As {Form, New})(Optional ByVal Connects As Boolean = True) As T
         Dim Form As New T
         Opened.Add(Form)
         Form.Show()
-        Assert.True(Until(Function() Connected(Form)))
+        If Connects Then Assert.True(Until(Function() Connected(Form)))
         Return Form
     End Function
 
     ''' <summary>
-    ''' The handles that this process holds on pseudo-terminals, where the stand-in boards sit.
+    ''' The pseudo-terminals that this process holds handles on, where the stand-in boards sit: a
+    ''' board's device path, once for each handle.
     ''' </summary>
-    Shared Function BoardHandles() As Integer
+    Shared Function BoardHandles() As String()
         Dim Target(255) As Byte
-        Return Directory.GetFiles("/proc/self/fd").Count(Function(Fd) Text.Encoding.UTF8.GetString(Target, 0, Math.Max(0, readlink(Fd, Target, 256))).StartsWith("/dev/pts/"))
+        Return Directory.GetFiles("/proc/self/fd").Select(Function(Fd) Text.Encoding.UTF8.GetString(Target, 0, Math.Max(0, readlink(Fd, Target, 256)))).Where(Function(Name) Name.StartsWith("/dev/pts/")).ToArray()
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -167,11 +168,11 @@ Public MustInherit Class PanelTests(Of T As {Form, New})
 
     <Fact>
     Sub ClosingReleasesTheBoard()
-        Dim Before As Integer = BoardHandles()
+        Dim Before As Integer = BoardHandles().Length
         Dim Form As T = Open(Of T)()
-        Assert.Equal(Before + 1, BoardHandles())
+        Assert.Equal(Before + 1, BoardHandles().Length)
         Form.Close()
-        Assert.Equal(Before, BoardHandles())
+        Assert.Equal(Before, BoardHandles().Length)
         Open(Of T)()
     End Sub
 End Class

@@ -113,8 +113,8 @@ Public Class Project
                     'If DBT_DEVICEREMOVECOMPLETE then device has been disconnected.
                     'Checks whether the removed device is the one in use and if so, disconnects the USB
                     If MyDeviceManagement.DeviceNameMatch(m, DevicePathName) Then
-                        'The device was disconnected.
-                        HIDHandle.Close()
+                        'The device was disconnected: its stream is closed with the handle.
+                        DisconnectHID()
                         DeviceDetected = False
                         DeviceDisconnected()
                     End If
@@ -191,6 +191,7 @@ Public Class Project
                                 If (Hid.HidD_GetSerialNumberString(HIDHandle, StringBuffer, 126)) Then
                                     SerialString = Marshal.PtrToStringAuto(StringBuffer)
                                 End If
+                                Marshal.FreeHGlobal(StringBuffer)
                                 If ManufacturerString = Nothing Then
                                     ManufacturerString = "N/A"
                                 End If
@@ -230,7 +231,10 @@ Public Class Project
                 0)
                 'Flush any waiting reports in the input buffer.
                 If HIDHandle.IsInvalid Then
+                    ' Another program holds the board, so it cannot be used and shows as
+                    ' disconnected.
                     ExclusiveAccess = True
+                    DeviceDetected = False
                 Else
                     If MyHid.Capabilities.InputReportByteLength > 0 Then
                         ReDim Preserve ReadBufferArray(MyHid.Capabilities.InputReportByteLength - 1)
@@ -258,8 +262,8 @@ Public Class Project
         Dim i As Integer
 
         Do While True
-            ' Any exception in an exchange is discarded and the loop keeps running; the worker
-            ' never returns.
+            ' Any exception in an exchange is discarded and the loop keeps running after the idle
+            ' wait; the worker never returns.
             Try
                 ' This gate checks only the attached flag and the request, not the communication
                 ' mode. So Reset, Bootloader, Read and a mode change still cause one exchange
@@ -290,7 +294,7 @@ Public Class Project
                     Thread.Sleep(5)
                 End If
             Catch ex As Exception
-
+                Thread.Sleep(5)
             End Try
         Loop
     End Sub
@@ -410,17 +414,17 @@ Public Class Project
             Revision = USBInData(2) And &HF
         End If
         VIncrement = USBInData(3) * 256 + USBInData(4)
-        VOffset = USBInData(5) * 256 + USBInData(6)
+        VOffset = CShort(USBInData(5)) << 8 Or USBInData(6)
         VInADCFactor = USBInData(7) * 256 + USBInData(8)
         VSetMax = USBInData(9) * 256 + USBInData(10)
         VSetMin = USBInData(11) * 256 + USBInData(12)
         VSet = USBInData(13) * 256 + USBInData(14)
-        PGain = USBInData(15) * 256 + USBInData(16)
-        IGain = USBInData(17) * 256 + USBInData(18)
-        DGain = USBInData(19) * 256 + USBInData(20)
+        PGain = CShort(USBInData(15)) << 8 Or USBInData(16)
+        IGain = CShort(USBInData(17)) << 8 Or USBInData(18)
+        DGain = CShort(USBInData(19)) << 8 Or USBInData(20)
         PWMDuty = USBInData(21) * 256 + USBInData(22)
         Vdd = USBInData(23) * 256 + USBInData(24)
-        VIn = USBInData(25) * 256 + USBInData(26)
+        VIn = CShort(USBInData(25)) << 8 Or USBInData(26)
         VRef = USBInData(27) * 256 + USBInData(28)
         PWMDutyMax = USBInData(29) * 256 + USBInData(30)
         OperatingMode = USBInData(31)
@@ -462,8 +466,8 @@ Public Class Project
             End If
             USBOutData(3) = VIncrement >> 8
             USBOutData(4) = VIncrement Mod 256
-            USBOutData(5) = VOffset >> 8
-            USBOutData(6) = VOffset Mod 256
+            USBOutData(5) = (VOffset >> 8) And &HFF
+            USBOutData(6) = VOffset And &HFF
             USBOutData(7) = VInADCFactor >> 8
             USBOutData(8) = VInADCFactor Mod 256
             USBOutData(9) = VSetMax >> 8
@@ -472,12 +476,12 @@ Public Class Project
             USBOutData(12) = VSetMin Mod 256
             USBOutData(13) = VSet >> 8
             USBOutData(14) = VSet Mod 256
-            USBOutData(15) = PGain >> 8
-            USBOutData(16) = PGain Mod 256
-            USBOutData(17) = IGain >> 8
-            USBOutData(18) = IGain Mod 256
-            USBOutData(19) = DGain >> 8
-            USBOutData(20) = DGain Mod 256
+            USBOutData(15) = (PGain >> 8) And &HFF
+            USBOutData(16) = PGain And &HFF
+            USBOutData(17) = (IGain >> 8) And &HFF
+            USBOutData(18) = IGain And &HFF
+            USBOutData(19) = (DGain >> 8) And &HFF
+            USBOutData(20) = DGain And &HFF
             USBOutData(31) = OperatingMode
         Else
             USBOutData(1) = &H0

@@ -179,8 +179,8 @@ Public Class Project
                     ' Only removal of the device at DevicePathName disconnects. Other HIDs are
                     ' ignored.
                     If Result = True Then
-                        ' Device removed was the target device.
-                        HIDHandle.Close()
+                        ' Device removed was the target device: its stream is closed with the handle.
+                        DisconnectHID()
                         DeviceDetected = False
                         DeviceDisconnected()
                     End If
@@ -298,6 +298,7 @@ Public Class Project
                                 If (Result = True) Then
                                     SerialString = Marshal.PtrToStringAuto(StringBuffer)
                                 End If
+                                Marshal.FreeHGlobal(StringBuffer)
 
                                 ' A VB comparison with Nothing is also True for an empty string,
                                 ' so empty descriptors show as "N/A" too.
@@ -350,11 +351,12 @@ Public Class Project
 
                 HIDHandle = FileIO.CreateFile(DevicePathName, FileIO.GENERIC_READ Or FileIO.GENERIC_WRITE, FileIO.FILE_SHARE_READ Or FileIO.FILE_SHARE_WRITE, IntPtr.Zero, FileIO.OPEN_EXISTING, 0, 0)
 
-                ' An invalid handle here means no stream is created, but the device is still
-                ' reported as connected.
+                ' An invalid handle here means no stream is created, so the device is reported as
+                ' disconnected.
                 If (HIDHandle.IsInvalid) Then
                     ' The device is in use by another application.
                     ExclusiveAccess = True
+                    DeviceDetected = False
                 Else
 
                     ' Create a buffer for an input report and create a FileStream that can use it.
@@ -398,7 +400,7 @@ Public Class Project
 
     ''' <summary>
     ''' Worker loop that never ends. Each cycle builds and writes one output report, then reads one
-    ''' input report. Exceptions are swallowed and the loop continues.
+    ''' input report. Exceptions are swallowed and the loop continues after the idle wait.
     ''' </summary>
     Private Sub ReadWriteThread_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles ReadWriteThread.DoWork
         Dim InputBuffer() As Byte = Nothing
@@ -440,7 +442,7 @@ Public Class Project
                     System.Threading.Thread.Sleep(5)
                 End If
             Catch ex As Exception
-
+                System.Threading.Thread.Sleep(5)
             End Try
         Loop
     End Sub
@@ -780,8 +782,9 @@ Public Class Project
 
                 'Update variables with current settings
                 If (OutputEnable = &H55) Then
-                    ISetBox.Value = IOutSet
-                    VSetBox.Value = VOutDesired
+                    ' A setting above a box's Maximum shows as the Maximum.
+                    ISetBox.Value = Math.Min(IOutSet, ISetBox.Maximum)
+                    VSetBox.Value = Math.Min(VOutDesired, VSetBox.Maximum)
                     OutputEnableDisableButton.Text = "Disable"
                 Else
                     OutputEnableDisableButton.Text = "Enable"
