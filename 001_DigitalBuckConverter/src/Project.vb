@@ -612,7 +612,7 @@ Public Class Project
         FirstSettings = False
     End Sub
 
-    Private Sub RadioButton1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CommunicationDisabled.CheckedChanged, ManualCommunication.CheckedChanged, IntervalCommunication.CheckedChanged, ContinousCommunication.CheckedChanged
+    Private Sub CommunicationMethod_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CommunicationDisabled.CheckedChanged, ManualCommunication.CheckedChanged, IntervalCommunication.CheckedChanged, ContinousCommunication.CheckedChanged
         USBWriteModeSelectionUpdate()
     End Sub
 
@@ -623,7 +623,7 @@ Public Class Project
         EnableUSBWrite = True
     End Sub
 
-    Private Sub NumericUpDown1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles USBCommunicationInterval.ValueChanged
+    Private Sub USBCommunicationInterval_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles USBCommunicationInterval.ValueChanged
         USBUpdateTimer.Interval = USBCommunicationInterval.Value
     End Sub
 
