@@ -220,10 +220,10 @@ Public Class Project
                 USBInDataLength = MyHid.Capabilities.InputReportByteLength
                 USBOutDataLength = MyHid.Capabilities.OutputReportByteLength
                 HIDHandle.Close()
-                ' Reopened with read and write access (&HC0000000) for the report exchanges, after
-                ' the query handle is closed.
+                ' Reopened with read and write access for the report exchanges, after the query
+                ' handle is closed.
                 HIDHandle = FileIO.CreateFile(DevicePathName, _
-                &HC0000000UI, _
+                FileIO.GENERIC_READ Or FileIO.GENERIC_WRITE, _
                 FileIO.FILE_SHARE_READ Or FileIO.FILE_SHARE_WRITE, _
                 IntPtr.Zero, _
                 FileIO.OPEN_EXISTING, _
