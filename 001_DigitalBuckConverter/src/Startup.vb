@@ -47,7 +47,7 @@ Module Startup
             Console.WriteLine()
             Console.Write("Press ENTER to continue")
             ' The typed text is discarded; this only waits for Enter.
-            Dim RL As String = Console.ReadLine
+            Console.ReadLine()
         End If
 
     End Sub

@@ -120,10 +120,9 @@ Public Class Project
 
     Private Sub RegisterDeviceChanges()
         'Request to receive a notification when a device is attached or removed.
-        'Use HIDImports to obtain the necessary GUID
+        'Use Hid to obtain the necessary GUID
 
         Dim DeviceBroadcastHeader As New DeviceManagement.DEV_BROADCAST_DEVICEINTERFACE
-        Dim Result As Boolean
         Dim DeviceBroadcastHeaderPointer As IntPtr = IntPtr.Zero
 
         Hid.HidD_GetHidGuid(HIDGuid)

@@ -36,7 +36,6 @@ Module Startup
         Dim Pause As Boolean = False    ' Initially we assume user did not request a pause before exit
         Dim x As Integer
         Dim KeyValuePair As String()    ' Pairs of key-value arguments (e.g., -S=8421 or -O)
-        Dim dummy As String
         
         ' Check command line parameters - note that the first argument is the path and file name
         ' of this application that Windows automatically adds for us.
@@ -58,7 +57,7 @@ Module Startup
             Console.Write("Press ENTER to continue")
             ' If input is redirected and already at its end, this returns Nothing at once instead
             ' of waiting.
-            dummy = Console.ReadLine()
+            Console.ReadLine()
         End If
         
     End Sub
