@@ -115,7 +115,6 @@ Public Class Project
                     If MyDeviceManagement.DeviceNameMatch(m, DevicePathName) Then
                         'The device was disconnected: its stream is closed with the handle.
                         DisconnectHID()
-                        DeviceDetected = False
                         DeviceDisconnected()
                     End If
                 Else

@@ -180,7 +180,6 @@ Public Class Project
                     If Result = True Then
                         ' Device removed was the target device: its stream is closed with the handle.
                         DisconnectHID()
-                        DeviceDetected = False
                         DeviceDisconnected()
                     End If
                 Else
